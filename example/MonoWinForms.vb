@@ -101,10 +101,15 @@ Public NotInheritable Class MonoWinForms
     End Sub
 
     ''' <summary>
-    ''' The item AddNew adds becomes the current one.
+    ''' The item AddNew adds becomes the current one, also for a grid that showed the list without it.
     ''' </summary>
     Public Shared Sub AddNew(ByVal __instance As BindingSource, ByVal __result As Object)
-        __instance.Position = __instance.IndexOf(__result)
+        Dim position As Integer = __instance.IndexOf(__result)
+        If __instance.Position = position Then
+            GetType(CurrencyManager).GetMethod("OnPositionChanged", Hidden).Invoke(__instance.CurrencyManager, New Object() {EventArgs.Empty})
+        Else
+            __instance.Position = position
+        End If
     End Sub
 
     ''' <summary>

@@ -109,15 +109,23 @@ End Class
 Public Class Shell
     Implements IDisposable
 
-    Public ReadOnly DataFile As String = Path.GetTempFileName()
+    Public ReadOnly DataFile As String
     Public ReadOnly Form As ShellForm
     Public ReadOnly View As IncomeResidency
 
-    Public Sub New(Optional ByVal changeData As Action(Of XDocument) = Nothing)
-        Dim data As XDocument = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ClinicData.xml"))
-        If changeData IsNot Nothing Then changeData(data)
-        data.Save(DataFile)
-        Form = New ShellForm(DataFile)
+    ''' <summary>
+    ''' Starts over a copy of the shipped data, changed first when asked, or over an earlier shell's data file.
+    ''' </summary>
+    Public Sub New(Optional ByVal changeData As Action(Of XDocument) = Nothing, Optional ByVal dataFile As String = Nothing)
+        If dataFile Is Nothing Then
+            Me.DataFile = Path.GetTempFileName()
+            Dim data As XDocument = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ClinicData.xml"))
+            If changeData IsNot Nothing Then changeData(data)
+            data.Save(Me.DataFile)
+        Else
+            Me.DataFile = dataFile
+        End If
+        Form = New ShellForm(Me.DataFile)
         Form.Show()
         View = Open()
     End Sub

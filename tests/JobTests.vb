@@ -1,4 +1,5 @@
 Imports Xunit
+Imports TALMEBEX.ClinicServices.IncomeResidency
 Imports TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities
 
 ''' <summary>
@@ -60,6 +61,7 @@ Public Class JobTests
                        Press(view.NavigatorIncomeDetermination, "btnNext")
                        Press(view.NavigatorIncomeDetermination, "btnEdit")
                        view.btnAddRow.PerformClick()
+                       Assert.Contains("Income Source is required.", shell.Messages)
                        EditCell(grid, 2, "CHSP")
                        EditCell(grid, 3, "PAYS")
                        EditCell(grid, 4, "200")
@@ -77,6 +79,220 @@ Public Class JobTests
                        Assert.Equal("Are you sure you want to delete this Income Determination Detail?", confirm.Text)
                        Assert.Equal(21150D, view.CurrentIncomeDeterm.TotalYearlyIncomeAmt.Value)
                        Assert.Contains(detail, view.CurrentIncomeDeterm.cIncomeDetermDetailDeletedList)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub AddingADeterminationShowsTheGuidelineForItsHouseholdSize()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim view = shell.View
+                       Press(view.NavigatorIncomeDetermination, "btnAdd")
+                       Assert.Equal(3, view.bsIncomeDeterm.Count)
+                       Assert.True(view.CurrentIncomeDeterm.isNew)
+                       Assert.Contains("Household Size is required.", shell.Messages)
+                       view.mtxtHouseholdSize.Focus()
+                       view.mtxtHouseholdSize.Text = "4"
+                       view.btnAddRow.PerformClick()
+                       Assert.Equal(4S, view.CurrentIncomeDeterm.HouseholdSizeNr.Value)
+                       EditCell(view.grdIncomeDetermination, 4, "1000")
+                       EditCell(view.grdIncomeDetermination, 6, "M   ")
+                       Assert.Equal("$5,083.00", view.lblEligibilityIncomeGuidelineData.Text)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub TheCalculatorPutsItsAverageOnTheCurrentRow()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim view = shell.View
+                       Press(view.NavigatorIncomeDetermination, "btnNext")
+                       Press(view.NavigatorIncomeDetermination, "btnEdit")
+                       Dim calculator As New Dialog(Function(window) Calculate(window, "400", "500"))
+                       ClickCell(view.grdIncomeDetermination, 5, 0)
+                       Assert.Equal("Income Calculator", calculator.Text)
+                       Dim detail = view.CurrentIncomeDeterm.cIncomeDetermDetailList(0)
+                       Assert.Equal(450D, detail.IncomeAmt.Value)
+                       Assert.Equal("W   ", detail.DetermPeriodCd)
+                       Assert.Equal(29600D, view.CurrentIncomeDeterm.TotalYearlyIncomeAmt.Value)
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Types weekly amounts into the calculator's first tab and closes it.
+    ''' </summary>
+    Private Shared Function Calculate(ByVal window As Form, ByVal ParamArray amounts As String()) As Boolean
+        Dim calculator = window.Controls.OfType(Of CalculatorView)().FirstOrDefault()
+        If calculator Is Nothing Then Return False
+        For index As Integer = 0 To amounts.Length - 1
+            calculator.IncomeCalculatorWeekly.Controls.Find("txtAmount" & (index + 1), True)(0).Text = amounts(index)
+        Next
+        calculator.btnClose.PerformClick()
+        Return True
+    End Function
+
+    <Fact()> _
+    Public Sub ImportCopiesTheSourcesOfTheLatestDetermination()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim view = shell.View
+                       Press(view.NavigatorIncomeDetermination, "btnAdd")
+                       view.btnImportSources.PerformClick()
+                       Dim details = view.CurrentIncomeDeterm.cIncomeDetermDetailList
+                       Assert.Equal({"WAGE", "SELF"}, details.Select(Function(d) d.IncomeSourceCd).ToArray())
+                       Assert.False(details(0).IncomeAmt.HasValue)
+                       Assert.Equal(2, view.grdIncomeDetermination.RowCount)
+                       Assert.False(view.btnImportSources.Enabled)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub AnAffidavitNeedsAReasonAndASignature()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim view = shell.View
+                       Press(view.NavigatorIncomeDetermination, "btnNext")
+                       Press(view.NavigatorIncomeDetermination, "btnEdit")
+                       EditCell(view.grdIncomeDetermination, 3, "AFFD")
+                       Assert.True(view.cboAffidavitReason.Enabled)
+                       Assert.Contains("Affidavit Reason is required.", shell.Messages)
+                       Assert.Contains("Signature is required.", shell.Messages)
+                       view.btnSignature.PerformClick()
+                       Dim signature = shell.Presenter.BenefitFamily.cSignatureImageList.Last()
+                       Assert.Equal(signature.ID, view.CurrentIncomeDeterm.SI_ID.Value)
+                       Assert.Equal("Parent/Guardian", signature.PersonType)
+                       Assert.False(view.btnSignature.Enabled)
+                       Assert.DoesNotContain("Signature is required.", shell.Messages)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub CheckingEligibilityHandsTheFamilyOn()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim view = shell.View
+                       Press(view.NavigatorIncomeDetermination, "btnNext")
+                       Press(view.NavigatorIncomeDetermination, "btnEdit")
+                       Assert.True(view.btnCheckEligibility.Enabled)
+                       view.btnCheckEligibility.PerformClick()
+                       Assert.Equal("Check income eligibility: Income check of economic unit 9/12/2024", shell.Popup)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub TheAdjunctEligibilityLinkHandsTheDeterminationOn()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim view = shell.View
+                       Dim link = view.llbAdjunctEligibility
+                       link.GetType().GetMethod("OnLinkClicked", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(link, New Object() {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+                       Dim family = view.CurrentIncomeFamily
+                       Assert.Equal(String.Format("Adjunct eligibility: economic unit {0}, family {1}, determination {2}, editing False, first determination {2}", family.ID, shell.Presenter.BenefitFamilyID, view.CurrentIncomeDeterm.ID), shell.Popup)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub DeletingADeterminationQueuesItAndItsAdjunctEligibilities()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim view = shell.View
+                       Press(view.NavigatorIncomeDetermination, "btnNext")
+                       Dim determination = view.CurrentIncomeDeterm
+                       Dim confirm = Ui.Answer("Yes")
+                       Press(view.NavigatorIncomeDetermination, "btnDelete")
+                       Assert.Equal("Are you sure you want to delete this Income Determination?", confirm.Text)
+                       Assert.Contains(determination, view.CurrentIncomeFamily.cIncomeDetermDeletedList)
+                       Assert.Equal(1, view.bsIncomeDeterm.Count)
+                       Assert.Equal(2, determination.cIncomeDetermDetailDeletedList.Count)
+                       For Each participant In shell.Presenter.BenefitFamily.AllParticipants.Take(2)
+                           Assert.Empty(participant.cAdjunctEligibilityList)
+                           Assert.Single(participant.cAdjunctEligibilityDeletedList)
+                       Next
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub SavingStoresTheFamilyAndRebindsReadOnly()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim view = shell.View
+                       Press(view.NavigatorIncomeDetermination, "btnNext")
+                       Press(view.NavigatorIncomeDetermination, "btnEdit")
+                       view.mtxtHouseholdSize.Focus()
+                       view.mtxtHouseholdSize.Text = "5"
+                       view.SetFocus()
+                       Dim determinationId = view.CurrentIncomeDeterm.ID
+                       shell.Menu("Save")
+                       Assert.Equal(determinationId, view.CurrentIncomeDeterm.ID)
+                       Assert.True(view.mtxtHouseholdSize.ReadOnly)
+                       Using reopened As New Shell(dataFile:=shell.DataFile)
+                           Assert.Equal(5S, reopened.Presenter.BenefitFamily.cIncomeFamilyList(0).cIncomeDetermList(1).HouseholdSizeNr.Value)
+                       End Using
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub SavingIsRefusedWhileTheLastValidationLeftErrors()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim stored = IO.File.ReadAllText(shell.DataFile)
+                       Press(shell.View.NavigatorIncomeDetermination, "btnAdd")
+                       Dim refusal = Ui.Answer("OK")
+                       shell.Menu("Save")
+                       Assert.StartsWith("Household Size is required.", refusal.Text)
+                       Assert.Equal(stored, IO.File.ReadAllText(shell.DataFile))
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub RefreshRebindsAndCloseReleasesTheBindings()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim view = shell.View
+                       shell.Presenter.BenefitFamily.cIncomeFamilyList(0).cIncomeDetermList.Add(New cIncomeDeterm())
+                       shell.Menu("Refresh")
+                       Assert.Equal(3, view.bsIncomeDeterm.Count)
+                       shell.Menu("Close")
+                       Assert.Null(view.bsIncomeDeterm)
+                       Assert.True(view.IsDisposed)
+                       Assert.Empty(shell.Workspace.Controls)
+                   End Using
+               End Sub)
+    End Sub
+
+    <Fact()> _
+    Public Sub ThePresenterServesTheRestOfTheProgram()
+        Ui.Run(Sub()
+                   Using shell As New Shell()
+                       Dim presenter = shell.Presenter
+                       Assert.True(presenter.ValidateSignature(presenter.GetSignaturePadEntity("INC", "ENGL")))
+                       Assert.False(presenter.ValidateSignature(presenter.GetSignaturePadEntity("INC", "XXXX")))
+                       Assert.Equal({"Signature Pad Text is required."}, shell.Messages)
+                       Assert.All(presenter.SignatureReasonList, Sub(code) Assert.Equal("A", code.Status))
+                       Dim reason = presenter.SignatureReasonList(0)
+                       Assert.Equal(reason.AssignedCd, presenter.AssignedCode(reason.LongDc))
+                       Dim created = presenter.CreateNewIncomeDetermination(Guid.NewGuid())
+                       Assert.Equal(1S, created.HouseHoldSizeMin)
+                       Assert.Equal(16S, created.HouseHoldSizeMax)
+                       Dim determinations As New TALMEBEX.Infrastructure.Interface.BusinessEntities.ClientList(Of cIncomeDeterm)
+                       determinations.Add(created)
+                       Assert.False(presenter.Validate(determinations, created.cIncomeDetermDetailList, True))
+                       Assert.Equal({"Household Size is required."}, shell.Messages)
+                       Dim confirm = Ui.Answer("No")
+                       Assert.False(presenter.GetDeleteConfirmation())
+                       Assert.Equal("Are you sure you want to delete this Income Residency?", confirm.Text)
+                       presenter.ClearMessages()
+                       Assert.Empty(shell.Messages)
                    End Using
                End Sub)
     End Sub

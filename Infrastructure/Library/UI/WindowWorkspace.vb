@@ -46,6 +46,8 @@ Namespace Infrastructure.Library.UI
             window.Controls.Add(view)
             view.Show()
             AddHandler window.FormClosing, AddressOf Window_FormClosing
+            ' Mono's ShowDialog disables every open form, a view that is a form too; the window keeps its view usable.
+            AddHandler window.Shown, Sub(sender, e) view.Enabled = True
             _windows.Add(smartPart, window)
             If TypeOf smartPartInfo Is DialogSmartPartInfo Then
                 window.ShowDialog()
