@@ -1,5 +1,4 @@
-' Contracts of the other TALMEBEX modules and services that Income/Residency calls (stand in for their interface
-' assemblies); written from the callers in this repository.
+' Contracts of the other TALMEBEX modules and services that Income/Residency calls, written from their callers in src/.
 Imports TALMEBEX.CodeController.Interface.BusinessEntities
 Imports TALMEBEX.SystemParameterController.Interface.BusinessEntities
 Imports TALMEBEX.ErrorMessageController.Interface.BusinessEntities

@@ -1,4 +1,4 @@
-' Business entities of the ClinicServicesDataModule (stand in for its interface assembly); written from the callers in this repository.
+' Business entities of the ClinicServicesDataModule, written from their callers in src/.
 Imports System.ComponentModel
 Imports Microsoft.Practices.EnterpriseLibrary.Validation
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities.WICValidator

@@ -1,4 +1,4 @@
-' Contract of the ClinicServicesDataModule (stands in for its interface assembly); written from the callers in this repository.
+' Contract of the ClinicServicesDataModule, written from its callers in src/.
 Imports TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities
 Imports TALMEBEX.ClinicServicesDataModule.Interface.Enumerations
 
