@@ -8,8 +8,8 @@ Imports HarmonyLib
 ''' does not take a Type as a data source's shape and leaves the position where it was after AddNew; its currency
 ''' manager reads a parent's Current at a stale position when a list is replaced and tells of a position change on
 ''' every reset; a data grid's combo box cell shows and stores the chosen text instead of mapping it through its
-''' DisplayMember and ValueMember. These patches, applied only under Mono, give those methods the .NET Framework's
-''' behaviour.
+''' DisplayMember and ValueMember, and an image cell without a value shows an error image instead of its column's
+''' Image. These patches, applied only under Mono, give those methods the .NET Framework's behaviour.
 ''' </summary>
 Public NotInheritable Class MonoWinForms
 
@@ -31,6 +31,7 @@ Public NotInheritable Class MonoWinForms
         patcher.Patch(comboCell.GetMethod("GetFormattedValue", Hidden), postfix:=Patch("ComboBoxCellFormattedValue"))
         patcher.Patch(comboCell.GetMethod("ParseFormattedValue"), Patch("ComboBoxCellParsedValue"))
         patcher.Patch(comboCell.GetMethod("InitializeEditingControl"), postfix:=Patch("ComboBoxCellEditing"))
+        patcher.Patch(GetType(DataGridViewImageCell).GetMethod("GetFormattedValue", Hidden), postfix:=Patch("ImageCellFormattedValue"))
     End Sub
 
     Private Shared Function Patch(ByVal name As String) As HarmonyMethod
@@ -150,6 +151,14 @@ Public NotInheritable Class MonoWinForms
         ElseIf editor.Items.Count > 0 Then
             editor.SelectedIndex = 0
         End If
+    End Sub
+
+    ''' <summary>
+    ''' An image cell without a value shows its column's Image.
+    ''' </summary>
+    Public Shared Sub ImageCellFormattedValue(ByVal __instance As DataGridViewImageCell, ByVal value As Object, ByRef __result As Object)
+        Dim column As DataGridViewImageColumn = TryCast(__instance.OwningColumn, DataGridViewImageColumn)
+        If value Is Nothing AndAlso column IsNot Nothing AndAlso column.Image IsNot Nothing Then __result = column.Image
     End Sub
 
     Private Shared Function ComboBoxItem(ByVal column As DataGridViewComboBoxColumn, ByVal memberName As String, ByVal wanted As Object) As Object
