@@ -1,5 +1,5 @@
 ' Stand-in for the Composite UI Application Block's event broker (Microsoft.Practices.CompositeUI.EventBroker):
-' a raised published event reaches every subscriber of the same topic within the publication's scope.
+' a raised published event reaches every subscriber of the same topic (global scope: in any work item of the tree).
 ' Written from its callers in this repository; not the published library.
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
@@ -9,8 +9,6 @@ Namespace CompositeUI.EventBroker
 
     Public Enum PublicationScope
         [Global]
-        WorkItem
-        Descendants
     End Enum
 
     Public Enum ThreadOption
@@ -23,22 +21,14 @@ Namespace CompositeUI.EventBroker
         Inherits Attribute
 
         Private ReadOnly _topic As String
-        Private ReadOnly _scope As PublicationScope
 
         Public Sub New(ByVal topic As String, ByVal scope As PublicationScope)
             _topic = topic
-            _scope = scope
         End Sub
 
         Public ReadOnly Property Topic() As String
             Get
                 Return _topic
-            End Get
-        End Property
-
-        Public ReadOnly Property Scope() As PublicationScope
-            Get
-                Return _scope
             End Get
         End Property
     End Class
@@ -76,21 +66,21 @@ Namespace CompositeUI.EventBroker
     End Class
 
     ''' <summary>
-    ''' Wires the published events and subscriber methods of the objects built in a tree of work items.
+    ''' Wires the published events and subscriber methods of the objects built in one tree of work items.
     ''' </summary>
     Friend NotInheritable Class Broker
         Private ReadOnly _publications As New List(Of Publication)
         Private ReadOnly _subscriptions As New List(Of Subscription)
 
-        Public Sub Register(ByVal instance As Object, ByVal workItem As WorkItem)
+        Public Sub Register(ByVal instance As Object)
             For Each published As EventInfo In instance.GetType().GetEvents()
                 For Each attribute As EventPublicationAttribute In published.GetCustomAttributes(GetType(EventPublicationAttribute), True)
-                    _publications.Add(New Publication(Me, instance, published, attribute, workItem))
+                    _publications.Add(New Publication(Me, instance, published, attribute))
                 Next
             Next
             For Each method As MethodInfo In instance.GetType().GetMethods()
                 For Each attribute As EventSubscriptionAttribute In method.GetCustomAttributes(GetType(EventSubscriptionAttribute), True)
-                    _subscriptions.Add(New Subscription(instance, method, attribute, workItem))
+                    _subscriptions.Add(New Subscription(instance, method, attribute))
                 Next
             Next
         End Sub
@@ -104,7 +94,7 @@ Namespace CompositeUI.EventBroker
         End Sub
 
         Public Sub Fire(ByVal publication As Publication, ByVal sender As Object, ByVal e As EventArgs)
-            For Each subscription As Subscription In _subscriptions.Where(Function(s) s.Topic = publication.Topic AndAlso publication.Reaches(s.WorkItem)).ToList()
+            For Each subscription As Subscription In _subscriptions.Where(Function(s) s.Topic = publication.Topic).ToList()
                 subscription.Invoke(sender, e)
             Next
         End Sub
@@ -115,15 +105,13 @@ Namespace CompositeUI.EventBroker
         Private ReadOnly _source As Object
         Private ReadOnly _event As EventInfo
         Private ReadOnly _attribute As EventPublicationAttribute
-        Private ReadOnly _workItem As WorkItem
         Private ReadOnly _handler As [Delegate]
 
-        Public Sub New(ByVal broker As Broker, ByVal source As Object, ByVal published As EventInfo, ByVal attribute As EventPublicationAttribute, ByVal workItem As WorkItem)
+        Public Sub New(ByVal broker As Broker, ByVal source As Object, ByVal published As EventInfo, ByVal attribute As EventPublicationAttribute)
             _broker = broker
             _source = source
             _event = published
             _attribute = attribute
-            _workItem = workItem
             _handler = [Delegate].CreateDelegate(published.EventHandlerType, Me, GetType(Publication).GetMethod("Raise"))
             published.AddEventHandler(source, _handler)
         End Sub
@@ -140,17 +128,6 @@ Namespace CompositeUI.EventBroker
             End Get
         End Property
 
-        Public Function Reaches(ByVal subscriber As WorkItem) As Boolean
-            Select Case _attribute.Scope
-                Case PublicationScope.WorkItem
-                    Return subscriber Is _workItem
-                Case PublicationScope.Descendants
-                    Return subscriber.IsSelfOrDescendantOf(_workItem)
-                Case Else
-                    Return True
-            End Select
-        End Function
-
         Public Sub Raise(ByVal sender As Object, ByVal e As EventArgs)
             _broker.Fire(Me, sender, e)
         End Sub
@@ -164,14 +141,12 @@ Namespace CompositeUI.EventBroker
         Private ReadOnly _target As Object
         Private ReadOnly _method As MethodInfo
         Private ReadOnly _attribute As EventSubscriptionAttribute
-        Private ReadOnly _workItem As WorkItem
         Private ReadOnly _userInterface As SynchronizationContext
 
-        Public Sub New(ByVal target As Object, ByVal method As MethodInfo, ByVal attribute As EventSubscriptionAttribute, ByVal workItem As WorkItem)
+        Public Sub New(ByVal target As Object, ByVal method As MethodInfo, ByVal attribute As EventSubscriptionAttribute)
             _target = target
             _method = method
             _attribute = attribute
-            _workItem = workItem
             _userInterface = SynchronizationContext.Current
         End Sub
 
@@ -184,12 +159,6 @@ Namespace CompositeUI.EventBroker
         Public ReadOnly Property Topic() As String
             Get
                 Return _attribute.Topic
-            End Get
-        End Property
-
-        Public ReadOnly Property WorkItem() As WorkItem
-            Get
-                Return _workItem
             End Get
         End Property
 

@@ -51,7 +51,7 @@ Namespace CompositeUI
                     member.SetValue(instance, workItem.Items.AddNew(member.PropertyType), Nothing)
                 End If
             Next
-            workItem.Broker.Register(instance, workItem)
+            workItem.Broker.Register(instance)
         End Sub
 
         Private Shared Function Resolve(ByVal type As Type, ByVal workItem As WorkItem) As Object

@@ -76,15 +76,6 @@ Namespace CompositeUI
             _parent = parent
             _broker = Nothing
         End Sub
-
-        Friend Function IsSelfOrDescendantOf(ByVal other As WorkItem) As Boolean
-            Dim current As WorkItem = Me
-            Do While current IsNot Nothing
-                If current Is other Then Return True
-                current = current.Parent
-            Loop
-            Return False
-        End Function
     End Class
 
     ''' <summary>
@@ -156,10 +147,6 @@ Namespace CompositeUI
             _items.Remove(item)
             _workItem.Broker.Unregister(item)
         End Sub
-
-        Public Function Contains(ByVal item As Object) As Boolean
-            Return _items.Contains(item)
-        End Function
     End Class
 
     Public Class WorkItemCollection
