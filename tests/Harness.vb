@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
+Imports Xunit
 Imports Example
 Imports TALMEBEX.ClinicServices.IncomeResidency
 
@@ -217,5 +218,44 @@ Public Module Gestures
         grid.GetType().GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New DataGridViewCellEventArgs(column, row)})
         Application.DoEvents()
     End Sub
+
+    ''' <summary>
+    ''' Puts the 11/18/2025 determination (first row: 575 bi-weekly) in edit mode.
+    ''' </summary>
+    Public Sub EditSecondDetermination(ByVal shell As Shell)
+        Press(shell.View.NavigatorIncomeDetermination, "btnNext")
+        Press(shell.View.NavigatorIncomeDetermination, "btnEdit")
+    End Sub
+
+    ''' <summary>
+    ''' Opens the calculator from the first detail row and runs body on it inside its modal loop; a failure is
+    ''' rethrown here, and a calculator that body left open is closed.
+    ''' </summary>
+    Public Sub UseCalculator(ByVal shell As Shell, ByVal body As Action(Of CalculatorView, Form))
+        Dim failure As ExceptionDispatchInfo = Nothing
+        Dim started As Boolean = False
+        Dim opened As New Dialog(Function(window)
+                                     Dim calculator = window.Controls.OfType(Of CalculatorView)().FirstOrDefault()
+                                     If started OrElse calculator Is Nothing Then Return False
+                                     started = True
+                                     Try
+                                         body(calculator, window)
+                                     Catch ex As Exception
+                                         failure = ExceptionDispatchInfo.Capture(ex)
+                                     End Try
+                                     If window.Visible AndAlso window.DialogResult = DialogResult.None Then
+                                         CType(Ui.Field(calculator, "_presenter"), CalculatorViewPresenter).MyWorkSpace.CanClose = True
+                                         window.Close()
+                                     End If
+                                     Return True
+                                 End Function)
+        ClickCell(shell.View.grdIncomeDetermination, 5, 0)
+        Assert.True(started, "The calculator did not open.")
+        If failure IsNot Nothing Then failure.Throw()
+    End Sub
+
+    Public Function Box(ByVal calculator As CalculatorView, ByVal tab As String, ByVal name As String) As TextBox
+        Return CType(calculator.Controls.Find("IncomeCalculator" & tab, True)(0).Controls(name), TextBox)
+    End Function
 
 End Module

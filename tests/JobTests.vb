@@ -58,8 +58,7 @@ Public Class JobTests
                    Using shell As New Shell()
                        Dim view = shell.View
                        Dim grid = view.grdIncomeDetermination
-                       Press(view.NavigatorIncomeDetermination, "btnNext")
-                       Press(view.NavigatorIncomeDetermination, "btnEdit")
+                       EditSecondDetermination(shell)
                        view.btnAddRow.PerformClick()
                        Assert.Contains("Income Source is required.", shell.Messages)
                        EditCell(grid, 2, "CHSP")
@@ -108,11 +107,13 @@ Public Class JobTests
         Ui.Run(Sub()
                    Using shell As New Shell()
                        Dim view = shell.View
-                       Press(view.NavigatorIncomeDetermination, "btnNext")
-                       Press(view.NavigatorIncomeDetermination, "btnEdit")
-                       Dim calculator As New Dialog(Function(window) Calculate(window, "400", "500"))
-                       ClickCell(view.grdIncomeDetermination, 5, 0)
-                       Assert.Equal("Income Calculator", calculator.Text)
+                       EditSecondDetermination(shell)
+                       UseCalculator(shell, Sub(calculator, window)
+                                                Assert.Equal("Income Calculator", window.Text)
+                                                Box(calculator, "Weekly", "txtAmount1").Text = "400"
+                                                Box(calculator, "Weekly", "txtAmount2").Text = "500"
+                                                calculator.btnClose.PerformClick()
+                                            End Sub)
                        Dim detail = view.CurrentIncomeDeterm.cIncomeDetermDetailList(0)
                        Assert.Equal(450D, detail.IncomeAmt.Value)
                        Assert.Equal("W   ", detail.DetermPeriodCd)
@@ -120,19 +121,6 @@ Public Class JobTests
                    End Using
                End Sub)
     End Sub
-
-    ''' <summary>
-    ''' Types weekly amounts into the calculator's first tab and closes it.
-    ''' </summary>
-    Private Shared Function Calculate(ByVal window As Form, ByVal ParamArray amounts As String()) As Boolean
-        Dim calculator = window.Controls.OfType(Of CalculatorView)().FirstOrDefault()
-        If calculator Is Nothing Then Return False
-        For index As Integer = 0 To amounts.Length - 1
-            calculator.IncomeCalculatorWeekly.Controls.Find("txtAmount" & (index + 1), True)(0).Text = amounts(index)
-        Next
-        calculator.btnClose.PerformClick()
-        Return True
-    End Function
 
     <Fact()> _
     Public Sub ImportCopiesTheSourcesOfTheLatestDetermination()
@@ -155,8 +143,7 @@ Public Class JobTests
         Ui.Run(Sub()
                    Using shell As New Shell()
                        Dim view = shell.View
-                       Press(view.NavigatorIncomeDetermination, "btnNext")
-                       Press(view.NavigatorIncomeDetermination, "btnEdit")
+                       EditSecondDetermination(shell)
                        EditCell(view.grdIncomeDetermination, 3, "AFFD")
                        Assert.True(view.cboAffidavitReason.Enabled)
                        Assert.Contains("Affidavit Reason is required.", shell.Messages)
@@ -176,8 +163,7 @@ Public Class JobTests
         Ui.Run(Sub()
                    Using shell As New Shell()
                        Dim view = shell.View
-                       Press(view.NavigatorIncomeDetermination, "btnNext")
-                       Press(view.NavigatorIncomeDetermination, "btnEdit")
+                       EditSecondDetermination(shell)
                        Assert.True(view.btnCheckEligibility.Enabled)
                        view.btnCheckEligibility.PerformClick()
                        Assert.Equal("Check income eligibility: Income check of economic unit 9/12/2024", shell.Popup)
@@ -224,8 +210,7 @@ Public Class JobTests
         Ui.Run(Sub()
                    Using shell As New Shell()
                        Dim view = shell.View
-                       Press(view.NavigatorIncomeDetermination, "btnNext")
-                       Press(view.NavigatorIncomeDetermination, "btnEdit")
+                       EditSecondDetermination(shell)
                        view.mtxtHouseholdSize.Focus()
                        view.mtxtHouseholdSize.Text = "5"
                        view.SetFocus()

@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports System.Runtime.ExceptionServices
 Imports Xunit
 Imports Microsoft.Practices.EnterpriseLibrary.Validation
 Imports TALMEBEX.ClinicServices.IncomeResidency
@@ -323,45 +322,6 @@ Public Class RuleTests
     ''' </summary>
     Private Shared Function Results(Of T)(ByVal target As T) As String()
         Return Validation.Validate(target).Cast(Of WICValidationResult)().Select(Function(result) result.Message & " " & String.Join(",", result.Parameters)).ToArray()
-    End Function
-
-    ''' <summary>
-    ''' Puts the 11/18/2025 determination (first row: 575 bi-weekly) in edit mode.
-    ''' </summary>
-    Private Shared Sub EditSecondDetermination(ByVal shell As Shell)
-        Press(shell.View.NavigatorIncomeDetermination, "btnNext")
-        Press(shell.View.NavigatorIncomeDetermination, "btnEdit")
-    End Sub
-
-    ''' <summary>
-    ''' Opens the calculator from the first detail row and runs body on it inside its modal loop; a failure is
-    ''' rethrown here, and a calculator that body left open is closed.
-    ''' </summary>
-    Private Shared Sub UseCalculator(ByVal shell As Shell, ByVal body As Action(Of CalculatorView, Form))
-        Dim failure As ExceptionDispatchInfo = Nothing
-        Dim started As Boolean = False
-        Dim opened As New Dialog(Function(window)
-                                     Dim calculator = window.Controls.OfType(Of CalculatorView)().FirstOrDefault()
-                                     If started OrElse calculator Is Nothing Then Return False
-                                     started = True
-                                     Try
-                                         body(calculator, window)
-                                     Catch ex As Exception
-                                         failure = ExceptionDispatchInfo.Capture(ex)
-                                     End Try
-                                     If window.Visible AndAlso window.DialogResult = DialogResult.None Then
-                                         CType(Ui.Field(calculator, "_presenter"), CalculatorViewPresenter).MyWorkSpace.CanClose = True
-                                         window.Close()
-                                     End If
-                                     Return True
-                                 End Function)
-        ClickCell(shell.View.grdIncomeDetermination, 5, 0)
-        Assert.True(started, "The calculator did not open.")
-        If failure IsNot Nothing Then failure.Throw()
-    End Sub
-
-    Private Shared Function Box(ByVal calculator As CalculatorView, ByVal tab As String, ByVal name As String) As TextBox
-        Return CType(calculator.Controls.Find("IncomeCalculator" & tab, True)(0).Controls(name), TextBox)
     End Function
 
     ''' <summary>
