@@ -89,6 +89,8 @@ Public Class JobTests
                        Dim view = shell.View
                        Press(view.NavigatorIncomeDetermination, "btnAdd")
                        Assert.Equal(3, view.bsIncomeDeterm.Count)
+                       Assert.False(view.mtxtHouseholdSize.ReadOnly)
+                       Assert.False(view.grdIncomeDetermination.ReadOnly)
                        Assert.True(view.CurrentIncomeDeterm.isNew)
                        Assert.Contains("Household Size is required.", shell.Messages)
                        view.mtxtHouseholdSize.Focus()
@@ -144,6 +146,7 @@ Public Class JobTests
                    Using shell As New Shell()
                        Dim view = shell.View
                        EditSecondDetermination(shell)
+                       Assert.Equal("", view.cboAffidavitReason.Text)
                        EditCell(view.grdIncomeDetermination, 3, "AFFD")
                        Assert.True(view.cboAffidavitReason.Enabled)
                        Assert.Contains("Affidavit Reason is required.", shell.Messages)
@@ -196,6 +199,7 @@ Public Class JobTests
                        Assert.Equal("Are you sure you want to delete this Income Determination?", confirm.Text)
                        Assert.Contains(determination, view.CurrentIncomeFamily.cIncomeDetermDeletedList)
                        Assert.Equal(1, view.bsIncomeDeterm.Count)
+                       Assert.Equal({"Monthly", "$1,450.00", "$4,109.00"}, {view.lblCalculationPeriodData.Text, view.lblCalculatedIncomeData.Text, view.lblEligibilityIncomeGuidelineData.Text})
                        Assert.Equal(2, determination.cIncomeDetermDetailDeletedList.Count)
                        For Each participant In shell.Presenter.BenefitFamily.AllParticipants.Take(2)
                            Assert.Empty(participant.cAdjunctEligibilityList)
@@ -213,10 +217,17 @@ Public Class JobTests
                        EditSecondDetermination(shell)
                        view.mtxtHouseholdSize.Focus()
                        view.mtxtHouseholdSize.Text = "5"
+                       view.btnAddRow.PerformClick()
+                       EditCell(view.grdIncomeDetermination, 2, "CHSP")
+                       EditCell(view.grdIncomeDetermination, 3, "PAYS")
+                       EditCell(view.grdIncomeDetermination, 4, "200")
+                       EditCell(view.grdIncomeDetermination, 6, "M   ")
                        view.SetFocus()
-                       Dim determinationId = view.CurrentIncomeDeterm.ID
+                       Dim determination = view.CurrentIncomeDeterm
                        shell.Menu("Save")
-                       Assert.Equal(determinationId, view.CurrentIncomeDeterm.ID)
+                       Assert.Same(determination, view.CurrentIncomeDeterm)
+                       Assert.Equal(23550D, determination.TotalYearlyIncomeAmt.Value)
+                       Assert.Equal("$23,550.00", view.lblCalculatedIncomeData.Text)
                        Assert.True(view.mtxtHouseholdSize.ReadOnly)
                        Using reopened As New Shell(dataFile:=shell.DataFile)
                            Assert.Equal(5S, reopened.Presenter.BenefitFamily.cIncomeFamilyList(0).cIncomeDetermList(1).HouseholdSizeNr.Value)

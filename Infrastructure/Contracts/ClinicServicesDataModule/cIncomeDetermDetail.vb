@@ -144,12 +144,15 @@ Namespace ClinicServicesDataModule.Interface.BusinessEntities
             End Set
         End Property
 
+        ''' <summary>
+        ''' The record's state, not a shown value: setting it raises no PropertyChanged.
+        ''' </summary>
         Public Property isNew() As Boolean
             Get
                 Return _isNew
             End Get
             Set(ByVal value As Boolean)
-                SetProperty(_isNew, value, "isNew")
+                _isNew = value
             End Set
         End Property
 
