@@ -6,8 +6,8 @@ Imports HarmonyLib
 ''' Runs the Windows Forms data binding of the module under Mono as the .NET Framework does it. Mono's
 ''' BindingSource drops a DataMember that does not yet resolve while the designer initialises the chained sources,
 ''' does not take a Type as a data source's shape and leaves the position where it was after AddNew; its currency
-''' manager reads a parent's Current at a stale position when a list is replaced and tells of a position change on
-''' every reset; a data grid's combo box cell shows and stores the chosen text instead of mapping it through its
+''' manager reads a parent's Current at a stale position when a list is replaced, tells of a position change on
+''' every reset and tells of none when removing the current last item moves it back; a data grid's combo box cell shows and stores the chosen text instead of mapping it through its
 ''' DisplayMember and ValueMember, and an image cell without a value shows an error image instead of its column's
 ''' Image. These patches, applied only under Mono, give those methods the .NET Framework's behaviour.
 ''' </summary>
@@ -83,11 +83,12 @@ Public NotInheritable Class MonoWinForms
     End Function
 
     ''' <summary>
-    ''' When its list is replaced, a currency manager moves to a position inside the new list before it tells
-    ''' anyone, as the .NET Framework's does.
+    ''' When its list is replaced, or its current last item removed, a currency manager moves to a position inside
+    ''' the list, telling of the new position, before it tells anyone of the change, as the .NET Framework's does.
     ''' </summary>
     Public Shared Sub ListChangedHandler(ByVal __instance As CurrencyManager, ByVal e As ListChangedEventArgs, ByVal ___list As IList, ByVal ___listposition As Integer)
-        If e.ListChangedType <> ListChangedType.Reset AndAlso e.ListChangedType < ListChangedType.PropertyDescriptorAdded Then Return
+        Dim currentDeleted As Boolean = e.ListChangedType = ListChangedType.ItemDeleted AndAlso e.NewIndex = ___listposition AndAlso ___list.Count > 0
+        If Not currentDeleted AndAlso e.ListChangedType <> ListChangedType.Reset AndAlso e.ListChangedType < ListChangedType.PropertyDescriptorAdded Then Return
         Dim position As Integer = Math.Min(Math.Max(___listposition, 0), ___list.Count - 1)
         If position = ___listposition Then Return
         GetType(CurrencyManager).GetMethod("ChangeRecordState", Hidden).Invoke(__instance, New Object() {position, False, False, True, False})

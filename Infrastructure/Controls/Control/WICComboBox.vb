@@ -35,7 +35,7 @@ Namespace Control
         End Property
 
         ''' <summary>
-        ''' Switches between the full and the active list, keeping the selected value, and disables
+        ''' Switches between the full and the active list, keeping the selected value or none, and disables
         ''' the box while read-only.
         ''' </summary>
         Public Property [ReadOnly]() As Boolean
@@ -72,7 +72,7 @@ Namespace Control
             If list Is DataSource Then Return
             Dim value As Object = SelectedValue
             DataSource = list
-            If value IsNot Nothing Then SelectedValue = value
+            If value IsNot Nothing Then SelectedValue = value Else SelectedIndex = -1
         End Sub
 
     End Class

@@ -26,8 +26,8 @@ Namespace Layout
             ClientSize = New Size(800, 500)
             _lblHeader = New Label With {.Name = "lblHeader", .Dock = DockStyle.Top, .Height = 24, .TextAlign = ContentAlignment.MiddleLeft, .Font = New Font("Tahoma", 10.0!, FontStyle.Bold), .BackColor = Color.MidnightBlue, .ForeColor = Color.WhiteSmoke}
             baseNavigatorUserControl = New Control.NavigatorUserControl With {.Name = "baseNavigatorUserControl", .Location = New Point(0, 25), .Size = New Size(800, 25)}
-            lblModifiedUser = New Label With {.Name = "lblModifiedUser", .Location = New Point(500, 482), .Size = New Size(200, 16), .TextAlign = ContentAlignment.MiddleRight, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
-            lblmodifiedDate = New Label With {.Name = "lblmodifiedDate", .Location = New Point(705, 482), .Size = New Size(90, 16), .TextAlign = ContentAlignment.MiddleRight, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
+            lblModifiedUser = New Label With {.Name = "lblModifiedUser", .Location = New Point(440, 482), .Size = New Size(200, 16), .TextAlign = ContentAlignment.MiddleRight, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
+            lblmodifiedDate = New Label With {.Name = "lblmodifiedDate", .Location = New Point(645, 482), .Size = New Size(150, 16), .TextAlign = ContentAlignment.MiddleRight, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
             txtFocus = New TextBox With {.Name = "txtFocus", .Location = New Point(0, 480), .Width = 1, .BorderStyle = BorderStyle.None, .TabStop = False, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Left}
             Controls.AddRange(New System.Windows.Forms.Control() {baseNavigatorUserControl, lblModifiedUser, lblmodifiedDate, txtFocus, _lblHeader})
             ResumeLayout(False)
@@ -58,10 +58,12 @@ Namespace Layout
         End Sub
 
         ''' <summary>
-        ''' Puts the child navigator in add mode and adds a new item to its source, making it current.
+        ''' Switches the panel to edit mode, puts the child navigator in add mode and adds a new item to its
+        ''' source, making it current.
         ''' </summary>
         Protected Sub OnAddNewItemClick()
             Dim child As Control.NavigatorUserControl = baseNavigatorUserControl.MychildNavigator
+            MakeReadOnly(False)
             child.CurrentlyAdding = True
             child.BindingSource.AddNew()
         End Sub
