@@ -7,9 +7,10 @@ Imports HarmonyLib
 ''' BindingSource drops a DataMember that does not yet resolve while the designer initialises the chained sources,
 ''' does not take a Type as a data source's shape and leaves the position where it was after AddNew; its currency
 ''' manager reads a parent's Current at a stale position when a list is replaced, tells of a position change on
-''' every reset and tells of none when removing the current last item moves it back; a data grid's combo box cell shows and stores the chosen text instead of mapping it through its
-''' DisplayMember and ValueMember, and an image cell without a value shows an error image instead of its column's
-''' Image. These patches, applied only under Mono, give those methods the .NET Framework's behaviour.
+''' every reset and tells of none when removing the current last item moves it back; a data grid's combo box cell
+''' shows and stores the chosen text instead of mapping it through its DisplayMember and ValueMember, and an image
+''' cell without a value shows an error image instead of its column's Image. These patches, applied only under Mono,
+''' give those methods the .NET Framework's behaviour.
 ''' </summary>
 Public NotInheritable Class MonoWinForms
 
