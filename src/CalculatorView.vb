@@ -90,9 +90,11 @@ Public Class CalculatorView
         If Convert.ToDouble(income) = 0 Then
             If System.Windows.Forms.MessageBox.Show(String.Format("No data provided for {0} income calculation.", incomeDesc), "Information", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = System.Windows.Forms.DialogResult.OK Then
 
+                Me._presenter.MyWorkSpace.CanClose = True
                 _presenter.Income = income
                 _presenter.IncomeType = String.Empty
                 Me._presenter.OnCloseView()
+                Exit Sub
             Else
                 Exit Sub
             End If

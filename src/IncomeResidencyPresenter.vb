@@ -198,13 +198,14 @@ Public Class IncomeResidencyPresenter
     End Property
 
     ''' <summary>
-    ''' Looks up the income family with the given ID and adds each of its determinations except
-    ''' the one whose ID is passed.
+    ''' Looks up the income family with the given ID and lists anew each of its determinations
+    ''' except the one whose ID is passed.
     ''' </summary>
     Default Public Property ListIncomeDetermination(ByVal incomeFamilyID As Guid, ByVal incomedeterminationid As Guid) As ClientList(Of cIncomeDeterm)
         Get
             Dim incomeFamilyItem As New cIncomeFamily
             Dim selectCriteria As Hashtable
+            Me._incomeDetermList = New ClientList(Of cIncomeDeterm)
             selectCriteria = New Hashtable
             selectCriteria.Add("ID", incomeFamilyID)
             IncomeFamily.FindFirstInTheList(selectCriteria, incomeFamilyItem)
@@ -1013,6 +1014,7 @@ Public Class IncomeResidencyPresenter
             Next
             Me.DisplayErrorMessages(errorMessageList)
         Catch ex As Exception
+            validationOk = False
         End Try
         Return validationOk
 

@@ -127,7 +127,7 @@ Public Class JobTests
     <Fact()> _
     Public Sub ImportCopiesTheSourcesOfTheLatestDetermination()
         Ui.Run(Sub()
-                   Using shell As New Shell()
+                   Using shell As New Shell(changeData:=Sub(data) data.Root.Descendants("IncomeFamily").Last().Attribute("EndDt").Remove())
                        Dim view = shell.View
                        Press(view.NavigatorIncomeDetermination, "btnAdd")
                        view.btnImportSources.PerformClick()
@@ -136,6 +136,11 @@ Public Class JobTests
                        Assert.False(details(0).IncomeAmt.HasValue)
                        Assert.Equal(2, view.grdIncomeDetermination.RowCount)
                        Assert.False(view.btnImportSources.Enabled)
+                       shell.Menu("Refresh")
+                       Press(view.NavigatorControl, "btnNext")
+                       Press(view.NavigatorIncomeDetermination, "btnAdd")
+                       view.btnImportSources.PerformClick()
+                       Assert.Equal({"UNEM"}, view.CurrentIncomeDeterm.cIncomeDetermDetailList.Select(Function(d) d.IncomeSourceCd).ToArray())
                    End Using
                End Sub)
     End Sub

@@ -27,6 +27,10 @@ Public Class RuleTests
                        Assert.False(shell.Presenter.validateIncome(determ, determ.cIncomeDetermDetailList))
                        Assert.Equal({"Household Size is required.", Warning}, shell.Messages)
                    End Using
+                   Using shell As New Shell(changeData:=Sub(data) data.Root.Element("ErrorMessages").Elements().First(Function(item) item.@ErrorNumber = "9001").Attribute("MessageBoxType").Remove())
+                       Dim determ = NewDeterm(shell, Nothing)
+                       Assert.False(shell.Presenter.validateIncome(determ, determ.cIncomeDetermDetailList))
+                   End Using
                End Sub)
     End Sub
 
@@ -156,8 +160,10 @@ Public Class RuleTests
                    Using shell As New Shell()
                        EditSecondDetermination(shell)
                        Dim closings As Integer
+                       Dim presenter As CalculatorViewPresenter = Nothing
                        UseCalculator(shell, Sub(calculator, window)
-                                                Assert.False(CType(Ui.Field(calculator, "_presenter"), CalculatorViewPresenter).MyWorkSpace.CanClose)
+                                                presenter = CType(Ui.Field(calculator, "_presenter"), CalculatorViewPresenter)
+                                                Assert.False(presenter.MyWorkSpace.CanClose)
                                                 AddHandler window.FormClosed, Sub(sender, e) closings += 1
                                                 window.Close()
                                                 Application.DoEvents()
@@ -172,6 +178,8 @@ Public Class RuleTests
                                                 Assert.Equal("No data provided for weekly income calculation.", confirm.Text)
                                             End Sub)
                        Assert.Equal(1, closings)
+                       Assert.Equal("", presenter.IncomeType)
+                       Assert.True(presenter.MyWorkSpace.CanClose)
                        Dim detail = shell.View.CurrentIncomeDeterm.cIncomeDetermDetailList(0)
                        Assert.Equal(575D, detail.IncomeAmt.Value)
                        Assert.Equal("B   ", detail.DetermPeriodCd)
