@@ -538,7 +538,7 @@ Public Class IncomeResidency
 
     ''' <summary>
     ''' The row being edited must validate before another row is added. Editing then starts in
-    ''' column 2, the income source, of the newly added row.
+    ''' the income source column of the newly added row.
     ''' </summary>
     Private Sub btnAddRow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAddRow.Click
 
@@ -554,11 +554,11 @@ Public Class IncomeResidency
 
         If grdIncomeDetermination.RowValid Then
             bsDetermDetail.AddNew()
-            grdIncomeDetermination.CurrentCell = grdIncomeDetermination.Item(2, grdIncomeDetermination.CurrentCell.RowIndex)
+            grdIncomeDetermination.CurrentCell = grdIncomeDetermination.Item(colIncomeSourceCd.Index, grdIncomeDetermination.CurrentCell.RowIndex)
             grdIncomeDetermination.BeginEdit(True)
             Return
         End If
-        grdIncomeDetermination.CurrentCell = grdIncomeDetermination.Item(2, grdIncomeDetermination.CurrentCell.RowIndex)
+        grdIncomeDetermination.CurrentCell = grdIncomeDetermination.Item(colIncomeSourceCd.Index, grdIncomeDetermination.CurrentCell.RowIndex)
     End Sub
 
     ''' <summary>
@@ -680,8 +680,8 @@ Public Class IncomeResidency
     Private _curValue3 As cCode
     ''' <summary>
     ''' Runs on every cell edit: it revalidates, then tailors the editor to the column. Amounts
-    ''' accept money with at most 7 integer digits. The combos in columns 2, 3 and 6 (source, proof,
-    ''' period) are switched to their active-only lists.
+    ''' accept money with at most 7 integer digits. The source, proof and period combos are switched
+    ''' to their active-only lists.
     ''' </summary>
     Private Sub grdIncomeDetermination_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles grdIncomeDetermination.EditingControlShowing
         ' Skipped while MakeReadOnly is toggling controls, because _bBindData is False then.
@@ -719,7 +719,7 @@ Public Class IncomeResidency
 
         Dim Cb1 As ComboBox = TryCast(grdIncomeDetermination.EditingControl, ComboBox)
 
-        If TypeOf Cb1 Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = 2 Then
+        If TypeOf Cb1 Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = colIncomeSourceCd.Index Then
 
             ' The prior selection is kept before the DataSource swap resets it. A code with status
             ' "D" is not in the active list, so the first active entry is chosen instead.
@@ -735,7 +735,7 @@ Public Class IncomeResidency
 
         Dim Cb2 As ComboBox = TryCast(grdIncomeDetermination.EditingControl, ComboBox)
 
-        If TypeOf Cb2 Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = 3 Then
+        If TypeOf Cb2 Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = colDetermMethodCd.Index Then
 
             _curValue2 = CType(Cb2.SelectedItem, cCode)
             Cb2.DataSource = _presenter.GetActiveIncomeDetailProof()
@@ -748,7 +748,7 @@ Public Class IncomeResidency
 
         Dim Cb3 As ComboBox = TryCast(grdIncomeDetermination.EditingControl, ComboBox)
 
-        If TypeOf Cb3 Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = 6 Then
+        If TypeOf Cb3 Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = colDetermPeriodCd.Index Then
 
             _curValue3 = CType(Cb3.SelectedItem, cCode)
             Cb3.DataSource = _presenter.GetActiveIncomeDetailPeriod()
@@ -1108,20 +1108,19 @@ Public Class IncomeResidency
     End Function
 
     ''' <summary>
-    ''' Annualises every grid row and sums the results. Cells(4) and Cells(6) are the amount and
-    ''' period columns by position, so reordering the grid columns changes this total. Rows missing
-    ''' an amount or a period are skipped. With no rows, or no complete row, the result is Nothing
-    ''' rather than zero. Monthly 1000 plus weekly 500 gives 38000.
+    ''' Annualises every grid row and sums the results. Rows missing an amount or a period are
+    ''' skipped. With no rows, or no complete row, the result is Nothing rather than zero. Monthly
+    ''' 1000 plus weekly 500 gives 38000.
     ''' </summary>
     Private Function AmountCalculatedByYear() As Nullable(Of Decimal)
         Dim amount As Nullable(Of Decimal) = Nothing
         If grdIncomeDetermination.RowCount > 0 Then
             For Index As Integer = 0 To grdIncomeDetermination.Rows.Count - 1
 
-                If Not grdIncomeDetermination.Rows.Item(Index).Cells(4).Value Is Nothing Then
-                    Dim value As Decimal = CType(grdIncomeDetermination.Rows.Item(Index).Cells(4).Value, Decimal)
-                    If Not grdIncomeDetermination.Rows.Item(Index).Cells(6).Value Is Nothing Then
-                        Dim IncomePeriod As String = grdIncomeDetermination.Rows.Item(Index).Cells(6).Value.ToString()
+                If Not grdIncomeDetermination.Rows.Item(Index).Cells(colIncomeAmt.Index).Value Is Nothing Then
+                    Dim value As Decimal = CType(grdIncomeDetermination.Rows.Item(Index).Cells(colIncomeAmt.Index).Value, Decimal)
+                    If Not grdIncomeDetermination.Rows.Item(Index).Cells(colDetermPeriodCd.Index).Value Is Nothing Then
+                        Dim IncomePeriod As String = grdIncomeDetermination.Rows.Item(Index).Cells(colDetermPeriodCd.Index).Value.ToString()
                         If Not String.IsNullOrEmpty(IncomePeriod) Then
                             Dim trimPeriod = IncomePeriod.Trim().ToUpper.ToString
                             If amount.HasValue Then
@@ -1154,10 +1153,10 @@ Public Class IncomeResidency
         If grdIncomeDetermination.RowCount > 0 Then
             For Index As Integer = 0 To grdIncomeDetermination.Rows.Count - 1
 
-                If Not grdIncomeDetermination.Rows.Item(Index).Cells(4).Value Is Nothing Then
-                    Dim value As Decimal = CType(grdIncomeDetermination.Rows.Item(Index).Cells(4).Value, Decimal)
-                    If Not grdIncomeDetermination.Rows.Item(Index).Cells(6).Value Is Nothing Then
-                        Dim IncomePeriod As String = grdIncomeDetermination.Rows.Item(Index).Cells(6).Value.ToString()
+                If Not grdIncomeDetermination.Rows.Item(Index).Cells(colIncomeAmt.Index).Value Is Nothing Then
+                    Dim value As Decimal = CType(grdIncomeDetermination.Rows.Item(Index).Cells(colIncomeAmt.Index).Value, Decimal)
+                    If Not grdIncomeDetermination.Rows.Item(Index).Cells(colDetermPeriodCd.Index).Value Is Nothing Then
+                        Dim IncomePeriod As String = grdIncomeDetermination.Rows.Item(Index).Cells(colDetermPeriodCd.Index).Value.ToString()
                         If Not String.IsNullOrEmpty(IncomePeriod) Then
                             Dim trimPeriod As String = Nothing
                             If PeriodC = "A" Then
@@ -1193,9 +1192,9 @@ Public Class IncomeResidency
         If grdIncomeDetermination.RowCount > 0 Then
             For Index As Integer = 0 To grdIncomeDetermination.Rows.Count - 1
 
-                If Not grdIncomeDetermination.Rows.Item(Index).Cells(6).Value Is Nothing Then
+                If Not grdIncomeDetermination.Rows.Item(Index).Cells(colDetermPeriodCd.Index).Value Is Nothing Then
 
-                    Dim IncomePeriod As String = grdIncomeDetermination.Rows.Item(Index).Cells(6).Value.ToString()
+                    Dim IncomePeriod As String = grdIncomeDetermination.Rows.Item(Index).Cells(colDetermPeriodCd.Index).Value.ToString()
 
                     If Not String.IsNullOrEmpty(IncomePeriod) Then
                         Dim trimPeriod = IncomePeriod.Trim().ToUpper.ToString
@@ -1484,14 +1483,14 @@ Public Class IncomeResidency
 #End Region
 
     ''' <summary>
-    ''' Column 7 (notes) gets a wrapped tooltip once it passes 75 characters. Column 5, the
-    ''' calculator image, always reads "Income Calculator".
+    ''' The notes column gets a wrapped tooltip once it passes 75 characters. The calculator image
+    ''' column always reads "Income Calculator".
     ''' </summary>
     Private Sub grdIncomeDetermination_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles grdIncomeDetermination.CellFormatting
         If Not e.Value Is Nothing Then
             Dim cell As DataGridViewCell = grdIncomeDetermination.Rows(e.RowIndex).Cells(e.ColumnIndex)
 
-            If e.ColumnIndex = 7 Then
+            If e.ColumnIndex = colNotes.Index Then
                 Dim Notes As String = e.Value.ToString
                 If Not Notes = Nothing Then
                     If Notes.Length > 75 Then
@@ -1502,7 +1501,7 @@ Public Class IncomeResidency
                 End If
 
             Else
-                If e.ColumnIndex = 5 Then
+                If e.ColumnIndex = colImage.Index Then
                     cell.ToolTipText = "Income Calculator"
                 Else
                     cell.ToolTipText = e.Value.ToString
