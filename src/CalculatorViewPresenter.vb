@@ -18,13 +18,13 @@ Public Class CalculatorViewPresenter
     ''' <summary>
     ''' Global scope delivers this topic to subscribers in any work item, not only this one.
     ''' </summary>
-    <EventPublication("IncomeCalculatorResponse", PublicationScope.Global)> _
+    <EventPublication(Constants.EventTopicNames.IncomeCalculatorResponse, PublicationScope.Global)> _
  Public Event SendResponse As EventHandler(Of EventArgs(Of CalculatedIncome))
 
     Public Overrides Sub OnViewReady()
         ' Requires a "ModalWindows" workspace of type WindowWorkspace; CType throws if it is
         ' another type.
-        _myWorkSpace = CType(WorkItem.Workspaces("ModalWindows"), WindowWorkspace)
+        _myWorkSpace = CType(WorkItem.Workspaces(Constants.WorkspaceNames.ModalWindows), WindowWorkspace)
         _myWorkSpace.CanClose = False
         MyBase.OnViewReady()
     End Sub

@@ -77,7 +77,7 @@ Public Class IncomeResidencyPresenter
     ''' </summary>
     <EventPublication("CheckIncomeEligibilityPopup", PublicationScope.Global)> _
     Public Event LoadCheckIncomeEligibilityPopUp As EventHandler(Of EventArgs)
-    <EventPublication("nodeClinicServicesActivityCalculator", PublicationScope.Global)> _
+    <EventPublication(Constants.EventTopicNames.ActivityCalculator, PublicationScope.Global)> _
     Public Event LoadCalculator As EventHandler(Of EventArgs)
 
 #End Region
@@ -1085,7 +1085,7 @@ Public Class IncomeResidencyPresenter
     End Sub
 
     ''Added081611
-    <EventSubscription("IncomeCalculatorResponse", ThreadOption.UserInterface)> _
+    <EventSubscription(Constants.EventTopicNames.IncomeCalculatorResponse, ThreadOption.UserInterface)> _
     Public Sub SendResponse(ByVal sender As Object, ByVal e As EventArgs(Of CalculatedIncome))
 
         ' ThreadOption.UserInterface delivers the calculator result on the UI thread, so the
