@@ -87,7 +87,7 @@ Public Class CalculatorView
         End Select
 
         ' A zero amount asks for confirmation first; Cancel keeps the pop-up open.
-        If Convert.ToDouble(income) = 0 Then
+        If income = 0 Then
             If System.Windows.Forms.MessageBox.Show(String.Format("No data provided for {0} income calculation.", incomeDesc), "Information", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = System.Windows.Forms.DialogResult.OK Then
 
                 Me._presenter.MyWorkSpace.CanClose = True

@@ -311,7 +311,7 @@ Public Class IncomeResidency
             Dim latestRecord As Boolean = FindLatestRecord()
             ' When provisional proof of income is "NO", the latest-record condition is replaced by
             ' having at least one detail row. The comparison ignores case.
-            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
                 latestRecord = (CurrentIncomeDeterm.cIncomeDetermDetailList.Count > 0)
             End If
 
@@ -333,7 +333,7 @@ Public Class IncomeResidency
             btnRemoveRow.Enabled = False
         End If
         Dim latestRecord As Boolean = FindLatestRecord()
-        If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+        If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
             latestRecord = (CurrentIncomeDeterm.cIncomeDetermDetailList.Count > 0)
         End If
         btnCheckEligibility.Enabled = valid AndAlso latestRecord
@@ -358,7 +358,7 @@ Public Class IncomeResidency
             Dim valid = _presenter.validateIncome(CurrentIncomeDeterm, CurrentIncomeDeterm.cIncomeDetermDetailList, False)
             Dim latestRecord As Boolean = FindLatestRecord()
 
-            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
                 latestRecord = CurrentIncomeDeterm.TotalYearlyIncomeString >= 0
             End If
 
@@ -400,7 +400,7 @@ Public Class IncomeResidency
             grdIncomeDetermination.RowValid = Not _presenter.IncomeDetailError
 
             Dim latestRecord As Boolean = FindLatestRecord()
-            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
                 latestRecord = CurrentIncomeDeterm.TotalYearlyIncomeString >= 0
             End If
             btnCheckEligibility.Enabled = valid AndAlso latestRecord
@@ -442,7 +442,7 @@ Public Class IncomeResidency
         Dim valid = _presenter.validateIncome(CurrentIncomeDeterm, CurrentIncomeDeterm.cIncomeDetermDetailList, False)
 
         Dim latestRecord As Boolean = FindLatestRecord()
-        If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+        If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
             latestRecord = (CurrentIncomeDeterm.TotalYearlyIncomeString) >= 0
         End If
 
@@ -546,7 +546,7 @@ Public Class IncomeResidency
 
         grdIncomeDetermination.Enabled = True
 
-        If Not CType(bsIncomeDeterm.Current, cIncomeDeterm) Is Nothing AndAlso grdIncomeDetermination.RowEditing > -1 AndAlso grdIncomeDetermination.RowCount > 0 Then
+        If Not bsIncomeDeterm.Current Is Nothing AndAlso grdIncomeDetermination.RowEditing > -1 AndAlso grdIncomeDetermination.RowCount > 0 Then
             grdIncomeDetermination.RowValid = _presenter.Validate(CurrentIncomeDeterm)
         Else
             grdIncomeDetermination.RowValid = True
@@ -567,7 +567,7 @@ Public Class IncomeResidency
     ''' </summary>
     Private Sub btnRemoveRow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRemoveRow.Click
 
-        If bsDetermDetail.Count > 0 AndAlso Not CType(bsDetermDetail.Current, cIncomeDetermDetail) Is Nothing Then
+        If bsDetermDetail.Count > 0 AndAlso Not bsDetermDetail.Current Is Nothing Then
             Dim del As cIncomeDetermDetail = CType(bsDetermDetail.Current, cIncomeDetermDetail)
 
             If _presenter.ConfirmDeletion("Income Determination Detail") Then
@@ -601,7 +601,7 @@ Public Class IncomeResidency
                 baseNavigatorUserControl.EnableNavigation = valid
 
                 Dim latestRecord As Boolean = FindLatestRecord()
-                If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+                If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
                     latestRecord = CurrentIncomeDeterm.TotalYearlyIncomeString >= 0
                 End If
                 btnCheckEligibility.Enabled = valid AndAlso latestRecord
@@ -666,7 +666,7 @@ Public Class IncomeResidency
 
 
         Dim latestRecord As Boolean = FindLatestRecord()
-        If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+        If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
             latestRecord = CurrentIncomeDeterm.TotalYearlyIncomeString >= 0
         End If
         btnCheckEligibility.Enabled = valid AndAlso latestRecord
@@ -694,7 +694,7 @@ Public Class IncomeResidency
             grdIncomeDetermination.RowValid = Not _presenter.IncomeDetailError
 
             Dim latestRecord As Boolean = FindLatestRecord()
-            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
                 latestRecord = CurrentIncomeDeterm.TotalYearlyIncomeString >= 0
             End If
             btnCheckEligibility.Enabled = valid AndAlso latestRecord
@@ -772,7 +772,7 @@ Public Class IncomeResidency
         CaptureSignature()
         Dim valid = _presenter.validateIncome(CurrentIncomeDeterm, CurrentIncomeDeterm.cIncomeDetermDetailList, True)
         Dim latestRecord As Boolean = FindLatestRecord()
-        If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+        If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
             latestRecord = (CurrentIncomeDeterm.TotalYearlyIncomeString >= 0)
         End If
         btnCheckEligibility.Enabled = valid AndAlso latestRecord
@@ -836,7 +836,7 @@ Public Class IncomeResidency
             baseNavigatorUserControl.EnableNavigation = valid
 
             Dim latestRecord As Boolean = FindLatestRecord()
-            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO".ToUpper Then
+            If Not String.IsNullOrEmpty(_presenter.ProvisionalProofIncome) AndAlso _presenter.ProvisionalProofIncome.ToUpper = "NO" Then
                 ' After an import, eligibility checking depends only on the latest-record rule,
                 ' not on validation.
                 latestRecord = CurrentIncomeDeterm.cIncomeDetermDetailList.Count > 0
@@ -943,7 +943,7 @@ Public Class IncomeResidency
     ''' every comparison elsewhere trims first. A Nothing input throws.
     ''' </summary>
     Private Function FormattedString(ByVal input As String) As String
-        Return input.Trim.ToString.PadRight(4).ToString
+        Return input.Trim.PadRight(4)
     End Function
 
 #Region "Other UI Methods"
@@ -1122,7 +1122,7 @@ Public Class IncomeResidency
                     If Not grdIncomeDetermination.Rows.Item(Index).Cells(colDetermPeriodCd.Index).Value Is Nothing Then
                         Dim IncomePeriod As String = grdIncomeDetermination.Rows.Item(Index).Cells(colDetermPeriodCd.Index).Value.ToString()
                         If Not String.IsNullOrEmpty(IncomePeriod) Then
-                            Dim trimPeriod = IncomePeriod.Trim().ToUpper.ToString
+                            Dim trimPeriod = IncomePeriod.Trim().ToUpper
                             If amount.HasValue Then
                                 amount = amount + AmountPeriod(value, trimPeriod)
                             Else
@@ -1160,7 +1160,7 @@ Public Class IncomeResidency
                         If Not String.IsNullOrEmpty(IncomePeriod) Then
                             Dim trimPeriod As String = Nothing
                             If PeriodC = "A" Then
-                                trimPeriod = IncomePeriod.Trim().ToUpper.ToString
+                                trimPeriod = IncomePeriod.Trim().ToUpper
                             End If
                             If amount.HasValue Then
                                 amount = amount + AmountPeriod(value, trimPeriod)
@@ -1197,7 +1197,7 @@ Public Class IncomeResidency
                     Dim IncomePeriod As String = grdIncomeDetermination.Rows.Item(Index).Cells(colDetermPeriodCd.Index).Value.ToString()
 
                     If Not String.IsNullOrEmpty(IncomePeriod) Then
-                        Dim trimPeriod = IncomePeriod.Trim().ToUpper.ToString
+                        Dim trimPeriod = IncomePeriod.Trim().ToUpper
                         If Not String.IsNullOrEmpty(trimPeriod) Then periodCol.Add(Item:=trimPeriod)
                     End If
                 End If
@@ -1419,7 +1419,7 @@ Public Class IncomeResidency
             lblCalculationPeriodData.Text = Nothing
         End If
 
-        If CType(CurrentIncomeDeterm.HouseholdSizeNr, Integer?) > 0 AndAlso CurrentIncomeDeterm.DetermPeriodCd IsNot Nothing Then
+        If CurrentIncomeDeterm.HouseholdSizeNr > 0 AndAlso CurrentIncomeDeterm.DetermPeriodCd IsNot Nothing Then
             Dim incomeRange As Nullable(Of Decimal) = New Nullable(Of Decimal)
             incomeRange = _presenter.GetEligibilityIncomeGuidelineAmount(CurrentIncomeDeterm.RecordedDt.Date, CurrentIncomeDeterm.HouseholdSizeNr, CurrentIncomeDeterm.DetermPeriodCd.Trim)
             If incomeRange > 0 Then

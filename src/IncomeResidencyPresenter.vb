@@ -351,8 +351,8 @@ Public Class IncomeResidencyPresenter
             If Not sysProofAddr Is Nothing Then
 
                 If Not String.IsNullOrEmpty(sysProofAddr.CharacterValue) AndAlso Not String.IsNullOrEmpty(sysProofAddr.CharacterValue.Trim) Then
-                    If sysProofAddr.CharacterValue.ToUpper() = "YES".ToUpper() Then
-                        provisionalAddress = sysProofAddr.CharacterValue.ToString()
+                    If sysProofAddr.CharacterValue.ToUpper() = "YES" Then
+                        provisionalAddress = sysProofAddr.CharacterValue
                     End If
                 End If
             End If
@@ -371,8 +371,8 @@ Public Class IncomeResidencyPresenter
             If Not SystemParam Is Nothing Then
 
                 If Not String.IsNullOrEmpty(SystemParam.CharacterValue) AndAlso Not String.IsNullOrEmpty(SystemParam.CharacterValue.Trim) Then
-                    If SystemParam.CharacterValue.ToUpper() = "YES".ToUpper() Then
-                        provisionalIncome = SystemParam.CharacterValue.ToString()
+                    If SystemParam.CharacterValue.ToUpper() = "YES" Then
+                        provisionalIncome = SystemParam.CharacterValue
                     End If
                 End If
             End If
@@ -692,7 +692,7 @@ Public Class IncomeResidencyPresenter
             save = MyBase.SaveBenefitFamily()
 
             'this code shows the error messages for the first time before any post backs.
-            If If(incfamily IsNot Nothing, 1, 0) = 1 Then
+            If incfamily IsNot Nothing Then
                 ' Rebinding with IDs keeps the current family in view, and also its
                 ' determination when one is selected. With no family the view binds with no
                 ' selection.
@@ -916,13 +916,13 @@ Public Class IncomeResidencyPresenter
                 If applicationList.Count > 0 Then
                     For Each application As cApplication In applicationList
                         If Not application Is Nothing AndAlso Not String.IsNullOrEmpty(application.ApplicationTypeCd) Then
-                            If application.ApplicationTypeCd.Trim.ToUpper() = "REG".Trim.ToUpper OrElse _
-                                application.ApplicationTypeCd.Trim.ToUpper() = "PREC".Trim.ToUpper Then
+                            If application.ApplicationTypeCd.Trim.ToUpper() = "REG" OrElse _
+                                application.ApplicationTypeCd.Trim.ToUpper() = "PREC" Then
                                 ' ProvisionalProofIncome returns "NO" unless the parameter
                                 ' reads YES in any case. In that case it returns the
                                 ' parameter's own text, which is why the comparison is
                                 ' upper-cased.
-                                If ProvisionalProofIncome.Trim.ToUpper() = "NO".Trim.ToUpper Then
+                                If ProvisionalProofIncome.Trim.ToUpper() = "NO" Then
                                     affidavitReasonExists = True
                                     Exit For
                                 End If
@@ -938,7 +938,7 @@ Public Class IncomeResidencyPresenter
             ' argument, not from incomeDeterm.cIncomeDetermDetailList.
             If affidavitReasonExists AndAlso incomeDetailList.Count = 0 Then
                 Dim e As cErrorMessage
-                e = validationService.GetErrorMessage(Convert.ToInt32(50010))
+                e = validationService.GetErrorMessage(50010)
                 e.PublicErrorDc = String.Format(e.PublicErrorDc, "At least one Income Determination record")
                 Me._strErrorMessage.AppendLine(e.PublicErrorDc)
                 errorMessageList.Add(e)
