@@ -858,13 +858,8 @@ Public Class IncomeResidency
     Private Sub llbAdjunctEligibility_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles llbAdjunctEligibility.LinkClicked
 
         ' prevent the boot out by not checking eligibility when in an adding/editing mode
-        Dim enableValidate As Boolean = False
+        Dim enableValidate As Boolean = _enableValidate
         Dim OgIncD_Id As Guid = Guid.Empty
-        If Not _enableValidate Then
-            enableValidate = False
-        Else
-            enableValidate = True
-        End If
         ' The family's first determination ID goes to the popup; it stays Guid.Empty when the
         ' family has none.
         If Not CurrentIncomeFamily Is Nothing AndAlso CurrentIncomeFamily.cIncomeDetermList.Count > 0 Then
@@ -1274,8 +1269,7 @@ Public Class IncomeResidency
     ''' "INC". When the pad returns an error message, the button is re-enabled for another try.
     ''' </summary>
     Private Sub CaptureSignature()
-        Dim signatureRequest As New SignatureRequest
-        Dim signatureResponse As New SignatureResponse
+        Dim signatureResponse As SignatureResponse
         Dim langcd As String
         If String.IsNullOrEmpty(_presenter.ClinicServiceDataModule.BenefitFamily.OutputLanguageCd) Then
             langcd = "ENGL"
@@ -1378,9 +1372,8 @@ Public Class IncomeResidency
     ''' </summary>
     Private Sub IncomeResidency_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
-        Dim h As Integer = Me.Size.Width
         Dim newsize As Size = NavigatorIncomeDetermination.Size
-        newsize.Width = h
+        newsize.Width = Me.Size.Width
 
         If Not newsize.Width < NavigatorIncomeDetermination.MinimumSize.Width Then
             NavigatorIncomeDetermination.Size = newsize
@@ -1420,8 +1413,7 @@ Public Class IncomeResidency
         End If
 
         If CurrentIncomeDeterm.HouseholdSizeNr > 0 AndAlso CurrentIncomeDeterm.DetermPeriodCd IsNot Nothing Then
-            Dim incomeRange As Nullable(Of Decimal) = New Nullable(Of Decimal)
-            incomeRange = _presenter.GetEligibilityIncomeGuidelineAmount(CurrentIncomeDeterm.RecordedDt.Date, CurrentIncomeDeterm.HouseholdSizeNr, CurrentIncomeDeterm.DetermPeriodCd.Trim)
+            Dim incomeRange As Nullable(Of Decimal) = _presenter.GetEligibilityIncomeGuidelineAmount(CurrentIncomeDeterm.RecordedDt.Date, CurrentIncomeDeterm.HouseholdSizeNr, CurrentIncomeDeterm.DetermPeriodCd.Trim)
             If incomeRange > 0 Then
                 lblEligibilityIncomeGuidelineData.Text = String.Format("{0:C}", incomeRange)
             Else
@@ -1448,8 +1440,7 @@ Public Class IncomeResidency
         ' Without a current determination, the lookup date is Date's default value.
         If Not CurrentIncomeDeterm Is Nothing Then RecordedDate = CurrentIncomeDeterm.RecordedDt.Date Else RecordedDate = Nothing
         If Not String.IsNullOrEmpty(sPeriodCode) Then
-            Dim incomeRange As Nullable(Of Decimal) = New Nullable(Of Decimal)
-            incomeRange = _presenter.GetEligibilityIncomeGuidelineAmount(RecordedDate, iHouseholdSize, sPeriodCode.Trim)
+            Dim incomeRange As Nullable(Of Decimal) = _presenter.GetEligibilityIncomeGuidelineAmount(RecordedDate, iHouseholdSize, sPeriodCode.Trim)
             If iHouseholdSize > 0 AndAlso incomeRange > 0 Then
                 lblEligibilityIncomeGuidelineData.Text = String.Format("{0:C}", incomeRange)
             Else

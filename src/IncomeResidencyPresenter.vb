@@ -273,8 +273,7 @@ Public Class IncomeResidencyPresenter
     Public ReadOnly Property FormattedFamilyAddress() As String
         Get
             Dim formattedAddress As String = String.Empty
-            Dim objAddress As cFamilyAddress = New cFamilyAddress
-            objAddress = Me.CurrentPhysicalAddress
+            Dim objAddress As cFamilyAddress = Me.CurrentPhysicalAddress
             If objAddress IsNot Nothing Then
                 If Not String.IsNullOrEmpty(objAddress.StreetAddrLine1) Then
                     formattedAddress = objAddress.StreetAddrLine1.Trim
@@ -492,7 +491,7 @@ Public Class IncomeResidencyPresenter
     ''Added102111
     Public ReadOnly Property SignatureReasonList() As ClientList(Of cCode)
         Get
-            Dim signatureCodeList As New ClientList(Of cCode)
+            Dim signatureCodeList As ClientList(Of cCode)
             Dim reasonlist As New ClientList(Of cCode)
             Dim selectCriteria As Hashtable
             ' Fetched fresh on every read and filtered down to Status "A".
@@ -1094,16 +1093,12 @@ Public Class IncomeResidencyPresenter
     End Sub
 
     Public Function GetSignaturePadEntity(ByVal typeCode As String, ByVal languageCode As String) As SignaturePadDatasetEntity
-        Dim entity As New SignaturePadDatasetEntity
-        entity = _systemAdminClinicService.GetSignaturePadTextByCode(typeCode, languageCode)
-        Return entity
+        Return _systemAdminClinicService.GetSignaturePadTextByCode(typeCode, languageCode)
     End Function
 
     ''Added102111
     Public Function GetSignatureFromPad(ByVal request As SignatureRequest) As SignatureResponse
-        Dim response As New SignatureResponse
-        response = _signatureService.GetSignature(request)
-        Return response
+        Return _signatureService.GetSignature(request)
     End Function
 
     ''Added102111
@@ -1140,7 +1135,7 @@ Public Class IncomeResidencyPresenter
         ' A null or empty description returns String.Empty without reading the code list.
         ' Otherwise the AssignedCd of the first entry whose LongDc matches is returned.
         If Not String.IsNullOrEmpty(longDescription) Then
-            Dim signatureCodeList As New ClientList(Of cCode)
+            Dim signatureCodeList As ClientList(Of cCode)
             Dim signature As New cCode
             signatureCodeList = _codeService.GetCodeList(CodeNameEnum.SignaturenoReasonCd, False).cCodeList
             Dim selectcriteria As New Hashtable
