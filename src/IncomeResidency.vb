@@ -498,8 +498,8 @@ Public Class IncomeResidency
             ' All detail rows are queued for deletion before the determination leaves the binding
             ' source, while CurrentIncomeDeterm still points at it.
             If CurrentIncomeDeterm.cIncomeDetermDetailList.Count > 0 Then
-                For Each elg As cIncomeDetermDetail In CurrentIncomeDeterm.cIncomeDetermDetailList
-                    CurrentIncomeDeterm.cIncomeDetermDetailDeletedList.Add(elg)
+                For Each detail As cIncomeDetermDetail In CurrentIncomeDeterm.cIncomeDetermDetailList
+                    CurrentIncomeDeterm.cIncomeDetermDetailDeletedList.Add(detail)
 
                 Next
             End If
@@ -675,9 +675,9 @@ Public Class IncomeResidency
 
     End Sub
 
-    Private _curValue1 As cCode
-    Private _curValue2 As cCode
-    Private _curValue3 As cCode
+    Private _curIncomeSource As cCode
+    Private _curIncomeProof As cCode
+    Private _curIncomePeriod As cCode
     ''' <summary>
     ''' Runs on every cell edit: it revalidates, then tailors the editor to the column. Amounts
     ''' accept money with at most 7 integer digits. The source, proof and period combos are switched
@@ -717,45 +717,45 @@ Public Class IncomeResidency
             End Select
         End If
 
-        Dim Cb1 As ComboBox = TryCast(grdIncomeDetermination.EditingControl, ComboBox)
+        Dim cboSource As ComboBox = TryCast(grdIncomeDetermination.EditingControl, ComboBox)
 
-        If TypeOf Cb1 Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = colIncomeSourceCd.Index Then
+        If TypeOf cboSource Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = colIncomeSourceCd.Index Then
 
             ' The prior selection is kept before the DataSource swap resets it. A code with status
             ' "D" is not in the active list, so the first active entry is chosen instead.
-            _curValue1 = CType(Cb1.SelectedItem, cCode)
-            Cb1.DataSource = _presenter.GetActiveIncomeDetailSource()
-            If _curValue1.Status <> "D" Then
-                Cb1.SelectedItem = _curValue1
+            _curIncomeSource = CType(cboSource.SelectedItem, cCode)
+            cboSource.DataSource = _presenter.GetActiveIncomeDetailSource()
+            If _curIncomeSource.Status <> "D" Then
+                cboSource.SelectedItem = _curIncomeSource
             Else
-                Cb1.SelectedIndex = 0
+                cboSource.SelectedIndex = 0
             End If
 
         End If
 
-        Dim Cb2 As ComboBox = TryCast(grdIncomeDetermination.EditingControl, ComboBox)
+        Dim cboProof As ComboBox = TryCast(grdIncomeDetermination.EditingControl, ComboBox)
 
-        If TypeOf Cb2 Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = colDetermMethodCd.Index Then
+        If TypeOf cboProof Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = colDetermMethodCd.Index Then
 
-            _curValue2 = CType(Cb2.SelectedItem, cCode)
-            Cb2.DataSource = _presenter.GetActiveIncomeDetailProof()
-            If _curValue2.Status <> "D" Then
-                Cb2.SelectedItem = _curValue2
+            _curIncomeProof = CType(cboProof.SelectedItem, cCode)
+            cboProof.DataSource = _presenter.GetActiveIncomeDetailProof()
+            If _curIncomeProof.Status <> "D" Then
+                cboProof.SelectedItem = _curIncomeProof
             Else
-                Cb2.SelectedIndex = 0
+                cboProof.SelectedIndex = 0
             End If
         End If
 
-        Dim Cb3 As ComboBox = TryCast(grdIncomeDetermination.EditingControl, ComboBox)
+        Dim cboPeriod As ComboBox = TryCast(grdIncomeDetermination.EditingControl, ComboBox)
 
-        If TypeOf Cb3 Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = colDetermPeriodCd.Index Then
+        If TypeOf cboPeriod Is ComboBox AndAlso grdIncomeDetermination.CurrentCell.ColumnIndex = colDetermPeriodCd.Index Then
 
-            _curValue3 = CType(Cb3.SelectedItem, cCode)
-            Cb3.DataSource = _presenter.GetActiveIncomeDetailPeriod()
-            If _curValue3.Status <> "D" Then
-                Cb3.SelectedItem = _curValue3
+            _curIncomePeriod = CType(cboPeriod.SelectedItem, cCode)
+            cboPeriod.DataSource = _presenter.GetActiveIncomeDetailPeriod()
+            If _curIncomePeriod.Status <> "D" Then
+                cboPeriod.SelectedItem = _curIncomePeriod
             Else
-                Cb3.SelectedIndex = 0
+                cboPeriod.SelectedIndex = 0
             End If
 
         End If
@@ -812,17 +812,17 @@ Public Class IncomeResidency
             BindIncomeDetermData()
 
             Dim copyDetail As cIncomeDetermDetail
-            For Each newdetail As cIncomeDetermDetail In recentIncomeDeterm.cIncomeDetermDetailList
+            For Each recentDetail As cIncomeDetermDetail In recentIncomeDeterm.cIncomeDetermDetailList
                 copyDetail = New cIncomeDetermDetail
                 copyDetail.ID = Guid.NewGuid()
                 copyDetail.IncD_ID = CurrentIncomeDeterm.ID
-                copyDetail.IncomeSourceCd = newdetail.IncomeSourceCd
+                copyDetail.IncomeSourceCd = recentDetail.IncomeSourceCd
                 copyDetail.IncomeAmt = Nothing
                 copyDetail.DetermMethodCd = Nothing
                 copyDetail.DetermPeriodCd = Nothing
                 copyDetail.Notes = Nothing
-                copyDetail.InsertStfpID = newdetail.InsertStfpID
-                copyDetail.InsertDt = newdetail.InsertDt
+                copyDetail.InsertStfpID = recentDetail.InsertStfpID
+                copyDetail.InsertDt = recentDetail.InsertDt
 
                 CurrentIncomeDeterm.cIncomeDetermDetailList.Add(copyDetail)
             Next
@@ -925,9 +925,9 @@ Public Class IncomeResidency
     Private Sub DeleteSignatureImage()
         If CurrentIncomeDeterm Is Nothing Then Exit Sub
 
-        Dim h As New Hashtable
-        h.Add("ID", CurrentIncomeDeterm.SI_ID)
-        Dim sig As cSignatureImage = _presenter.BenefitFamily.cSignatureImageList.FindFirstInTheList(h)
+        Dim selectCriteria As New Hashtable
+        selectCriteria.Add("ID", CurrentIncomeDeterm.SI_ID)
+        Dim sig As cSignatureImage = _presenter.BenefitFamily.cSignatureImageList.FindFirstInTheList(selectCriteria)
         If sig Is Nothing Then Exit Sub
         If sig.isNew Then _presenter.BenefitFamily.cSignatureImageList.Remove(sig)
 
@@ -992,7 +992,7 @@ Public Class IncomeResidency
     ''' use and no signature is linked yet.
     ''' </summary>
     Private Function AffidavitReasonRequired() As Boolean
-        Dim BoolVal As Boolean = False
+        Dim affidavitUsed As Boolean = False
 
         If Not CurrentIncomeDeterm Is Nothing Then
 
@@ -1002,7 +1002,7 @@ Public Class IncomeResidency
                 If Not String.IsNullOrEmpty(incomefamilyDetermdetail.DetermMethodCd) Then
 
                     If incomefamilyDetermdetail.DetermMethodCd.Equals("AFFD") Then
-                        BoolVal = True
+                        affidavitUsed = True
                         Exit For
 
                     End If
@@ -1010,25 +1010,25 @@ Public Class IncomeResidency
                 End If
             Next
 
-            If Not BoolVal AndAlso (Not CurrentIncomeDeterm.SI_ID Is Nothing AndAlso CurrentIncomeDeterm.SI_ID <> Guid.Empty) Then
+            If Not affidavitUsed AndAlso (Not CurrentIncomeDeterm.SI_ID Is Nothing AndAlso CurrentIncomeDeterm.SI_ID <> Guid.Empty) Then
                 CurrentIncomeDeterm.SI_ID = Nothing
             End If
 
 
-            btnSignature.Enabled = BoolVal AndAlso (Not CurrentIncomeDeterm.SI_ID.HasValue OrElse CurrentIncomeDeterm.SI_ID.Value = Guid.Empty)
+            btnSignature.Enabled = affidavitUsed AndAlso (Not CurrentIncomeDeterm.SI_ID.HasValue OrElse CurrentIncomeDeterm.SI_ID.Value = Guid.Empty)
 
 
-            If Not BoolVal AndAlso Not String.IsNullOrEmpty(CurrentIncomeDeterm.AffidavitReasonCd) Then
+            If Not affidavitUsed AndAlso Not String.IsNullOrEmpty(CurrentIncomeDeterm.AffidavitReasonCd) Then
                 CurrentIncomeDeterm.AffidavitReasonCd = Nothing
                 cboAffidavitReason.SelectedIndex = 0
 
             End If
         End If
 
-        cboAffidavitReason.Enabled = BoolVal
-        WicExtender1.SetRequired(lblAffidavitReason, BoolVal)
+        cboAffidavitReason.Enabled = affidavitUsed
+        WicExtender1.SetRequired(lblAffidavitReason, affidavitUsed)
 
-        Return BoolVal
+        Return affidavitUsed
 
     End Function
 
