@@ -54,7 +54,7 @@ Public Class ModuleController
     ''' here.
     ''' </summary>
     <EventSubscription("nodeClinicServicesFamilyIntakeIncomeResidency", Thread:=ThreadOption.UserInterface)> _
-    Public Sub OnShowAppointmentHistory(ByVal sender As Object, ByVal e As EventArgs)
+    Public Sub OnShowIncomeResidency(ByVal sender As Object, ByVal e As EventArgs)
 
         ' Any exception is swallowed, so a failed show leaves the event with no visible effect.
         Try
