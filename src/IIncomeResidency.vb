@@ -10,6 +10,7 @@ Public Interface IIncomeResidency
     Sub SetFocus()
     Sub FormValidate()
     Sub Preparetosave()
+    Sub ResumeEditing()
     Sub PrepareToClose()
     ''' <summary>
     ''' Takes a Boolean, so the same call can both lock and unlock editing.

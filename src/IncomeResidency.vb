@@ -214,10 +214,15 @@ Public Class IncomeResidency
     End Sub
 
     ''' <summary>
-    ''' Detaches the grid from the detail source before saving; BindData attaches it again.
+    ''' Detaches the grid from the detail source before saving; BindData attaches it again after
+    ''' a save, and ResumeEditing after a refused one.
     ''' </summary>
     Public Sub Preparetosave() Implements IIncomeResidency.Preparetosave
         grdIncomeDetermination.DataSource = Nothing
+    End Sub
+
+    Public Sub ResumeEditing() Implements IIncomeResidency.ResumeEditing
+        grdIncomeDetermination.DataSource = bsDetermDetail
     End Sub
 
     Public Sub FormValidate() Implements IIncomeResidency.FormValidate

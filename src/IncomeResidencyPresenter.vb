@@ -670,8 +670,8 @@ Public Class IncomeResidencyPresenter
         Me.View.SetFocus()
 
         ' Save proceeds only when the text gathered by the last validation is empty. Otherwise
-        ' that text is shown in a message box and the save returns False. ClearErrorDisplay
-        ' empties the buffer.
+        ' that text is shown in a message box, the grid is attached again so the rows can be
+        ' corrected, and the save returns False. ClearErrorDisplay empties the buffer.
         If _strErrorMessage Is Nothing Then
             _strErrorMessage = New StringBuilder()
         End If
@@ -705,6 +705,7 @@ Public Class IncomeResidencyPresenter
             End If
         Else
             MessageBox.Show(_strErrorMessage.ToString, "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Me.View.ResumeEditing()
 
             save = False
         End If

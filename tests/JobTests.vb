@@ -251,6 +251,16 @@ Public Class JobTests
                        shell.Menu("Save")
                        Assert.StartsWith("Household Size is required.", refusal.Text)
                        Assert.Equal(stored, IO.File.ReadAllText(shell.DataFile))
+                       Dim view = shell.View
+                       view.mtxtHouseholdSize.Focus()
+                       view.mtxtHouseholdSize.Text = "2"
+                       view.btnAddRow.PerformClick()
+                       EditCell(view.grdIncomeDetermination, 4, "700")
+                       refusal = Ui.Answer("OK")
+                       shell.Menu("Save")
+                       Assert.Contains("Proof is required.", refusal.Text)
+                       Assert.Same(view.bsDetermDetail, view.grdIncomeDetermination.DataSource)
+                       Assert.Equal("700.00", view.grdIncomeDetermination(4, 0).Value)
                    End Using
                End Sub)
     End Sub
